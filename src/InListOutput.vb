@@ -1,0 +1,15 @@
+Public Class InListOutput
+
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+    End Sub
+
+    Public Sub add_to_box(pci As String)
+        ListBox1.Items.Add(pci.ToUpper.Replace("#", "\"))
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ok_btn.Click
+        Me.Close()
+    End Sub
+
+End Class
