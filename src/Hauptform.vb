@@ -120,8 +120,7 @@ Public Class Hauptform
                         Panel1.Controls.Add(usrCntl_)
                     Else
                         Panel1.Controls.Clear()
-                        Dim usrCntl_ = New Hauptfenster()
-                        Panel1.Controls.Add(usrCntl_)
+                        Panel1.Controls.Add(usrCntl)
                     End If
                 End If
             End If
