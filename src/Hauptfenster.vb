@@ -701,7 +701,7 @@ Public Class Hauptfenster
                 If My.Computer.FileSystem.FileExists(treiber_copy_quelle + "mv91xx.sys") And My.Computer.FileSystem.FileExists(treiber_copy_quelle + "mv91xxm.dll") And My.Computer.FileSystem.FileExists(treiber_copy_quelle + "mvxxmm.sys") Then
                     If Not My.Computer.FileSystem.FileExists(Hauptform.copyquelletextbox_str & "system32\drivers\mv91xx.sys") Or Hauptform.hauptfenster_standard = False Then
                         Try
-                            My.Computer.FileSystem.CopyFile(treiber_copy_quelle + "mvs91xx.sys", Hauptform.copyquelletextbox_str & "system32\drivers\mv91xx.sys", True)
+                            My.Computer.FileSystem.CopyFile(treiber_copy_quelle + "mv91xx.sys", Hauptform.copyquelletextbox_str & "system32\drivers\mv91xx.sys", True)
                             My.Computer.FileSystem.CopyFile(treiber_copy_quelle + "mv91xxm.dll", Hauptform.copyquelletextbox_str & "system32\drivers\mv91xxm.dll", True)
                             My.Computer.FileSystem.CopyFile(treiber_copy_quelle + "mvxxmm.sys", Hauptform.copyquelletextbox_str & "system32\drivers\mvxxmm.sys", True)
                         Catch ex As Exception
@@ -1219,12 +1219,12 @@ Public Class Hauptfenster
                 End If
 
                 If Hauptform.load_amd_sata And os = "XP" And is64bit Or Hauptform.load_amd_sata And Not os = "XP" Then
-                    regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Services\amd_sata.sys", True)
+                    regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Services\amd_sata", True)
                     If regkey_write Is Nothing Or Hauptform.hauptfenster_standard = False Then
                         If regkey_write Is Nothing Then
-                            regkey_write = system_reg_key.CreateSubKey(enum_ControlSet + "\Services\amd_sata.sys")
+                            regkey_write = system_reg_key.CreateSubKey(enum_ControlSet + "\Services\amd_sata")
                             regkey_write.Close()
-                            regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Services\amd_sata.sys", True)
+                            regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Services\amd_sata", True)
                         End If
                         regkey_write.SetValue("ErrorControl", 1, Microsoft.Win32.RegistryValueKind.DWord)
                         regkey_write.SetValue("Group", "SCSI Miniport", Microsoft.Win32.RegistryValueKind.String)
