@@ -3,7 +3,7 @@
 # and the host names that the program pings before it asks the server pointed at 127.0.0.1.
 set -e
 cd "$(dirname "$0")"
-if ! mysqladmin ping --silent 2>/dev/null; then
+if ! mysqladmin ping --silent > /dev/null 2>&1; then
   service mariadb start >/dev/null
 fi
 mysql -u root < vendor-db.sql

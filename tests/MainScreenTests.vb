@@ -3,6 +3,15 @@ Imports System.Reflection
 ''' <summary>The main screen (Hauptfenster) on an external system, with its hives through stubs/REG.</summary>
 Public Class MainScreenTests
 
+    ''' <summary>Types the external Windows folder into the main screen and clicks one of its buttons.</summary>
+    Private Shared Sub ClickOnExternSystem(ByVal windows As String, ByVal button As Func(Of Hauptfenster, Button))
+        Ui.Run(Sub()
+                   Dim screen As Hauptfenster = Ui.MainScreen()
+                   screen.copyquelle_txtbox.Text = windows
+                   button(screen).PerformClick()
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub LocalAndExtern_SwitchPathAndRestore_AndADroppedFolderFillsThePath()
         Ui.Run(Sub()
@@ -21,14 +30,12 @@ Public Class MainScreenTests
     <Fact>
     Public Sub Analyse_ListsSupportedIdsOfTheDefaultControlSet_AndLeavesTheHiveAsItWas()
         Dim windows As String = ExternSystem.Create()
+        ClickOnExternSystem(windows, Function(s) s.analyse_btn)
+        Assert.Empty(Ui.Answered)
         Ui.Run(Sub()
-                   Dim screen As Hauptfenster = Ui.MainScreen()
-                   screen.copyquelle_txtbox.Text = windows
-                   screen.analyse_btn.PerformClick()
                    Assert.True(Ui.Forms.InListOutput.Visible)
                    Assert.Equal({"IASTOR = PCI\VEN_8086&DEV_2922&CC_0106", "PCIIDE (ATAPI) = PCI\VEN_1106&DEV_0571"}, Ui.Forms.InListOutput.ListBox1.Items.Cast(Of String)())
                End Sub)
-        Assert.Empty(Ui.Answered)
         Assert.Equal(ExternSystem.SystemHive, File.ReadAllLines(ExternSystem.Config(windows, "system")))
         Assert.Null(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("DP_SYSTEM_TEMP"))
     End Sub
@@ -36,11 +43,7 @@ Public Class MainScreenTests
     <Fact>
     Public Sub BackupReg_CopiesTheFiveHivesToDP_REG_BACKUP()
         Dim windows As String = ExternSystem.Create()
-        Ui.Run(Sub()
-                   Dim screen As Hauptfenster = Ui.MainScreen()
-                   screen.copyquelle_txtbox.Text = windows
-                   screen.backup_reg_btn.PerformClick()
-               End Sub)
+        ClickOnExternSystem(windows, Function(s) s.backup_reg_btn)
         Assert.Equal({"DRATEREX Hardware Migration - REG backup complete: Registry backup finished with success."}, Ui.Answered)
         For Each hive As String In {"system", "software", "security", "default", "sam"}
             Assert.Equal(File.ReadAllText(ExternSystem.Config(windows, hive)), File.ReadAllText(ExternSystem.Config(windows, "DP_REG_BACKUP/" & hive)))
@@ -59,11 +62,7 @@ Public Class MainScreenTests
         Dim screens As New Dictionary(Of String, Func(Of Hauptfenster, Button)) From {
             {"DP_REG_BACKUP", Function(s) s.restore_reg_btn}, {"DP_REG_BACKUP_ORIG", Function(s) s.restore2_btn}}
         For Each restore In screens
-            Ui.Run(Sub()
-                       Dim screen As Hauptfenster = Ui.MainScreen()
-                       screen.copyquelle_txtbox.Text = windows
-                       restore.Value(screen).PerformClick()
-                   End Sub)
+            ClickOnExternSystem(windows, restore.Value)
             Assert.Equal("DRATEREX Hardware Migration - REG restore complete: Registry restore finished with success.", Ui.Answered.Last())
             For Each hive As String In {"system", "software", "security", "default", "sam"}
                 Assert.Equal(restore.Key & " " & hive, File.ReadAllText(ExternSystem.Config(windows, hive)))
@@ -85,14 +84,10 @@ Public Class MainScreenTests
             Tuple.Create("", New Func(Of Hauptfenster, Button)(Function(s) s.backup_reg_btn), "Extern path is not specified!"),
             Tuple.Create(noSystem, New Func(Of Hauptfenster, Button)(Function(s) s.backup_reg_btn), "Could not find SYSTEM file")}
         For Each check In expected
-            Ui.Run(Sub()
-                       Dim screen As Hauptfenster = Ui.MainScreen()
-                       screen.copyquelle_txtbox.Text = check.Item1
-                       check.Item2(screen).PerformClick()
-                       Assert.False(Ui.Forms.InListOutput.Visible)
-                   End Sub)
+            ClickOnExternSystem(check.Item1, check.Item2)
             Assert.Single(Ui.Answered)
             Assert.Contains(": " & check.Item3, Ui.Answered(0))
+            Ui.Run(Sub() Assert.False(Ui.Forms.InListOutput.Visible))
         Next
         Assert.False(Directory.Exists(ExternSystem.Config(noSystem, "DP_REG_BACKUP")))
     End Sub
@@ -101,11 +96,7 @@ Public Class MainScreenTests
     Public Sub RestoreWithoutBackup_ReportsTheMissingBackupFolder()
         Dim windows As String = ExternSystem.Create()
         For Each restore As Func(Of Hauptfenster, Button) In {Function(s As Hauptfenster) s.restore_reg_btn, Function(s As Hauptfenster) s.restore2_btn}
-            Ui.Run(Sub()
-                       Dim screen As Hauptfenster = Ui.MainScreen()
-                       screen.copyquelle_txtbox.Text = windows
-                       restore(screen).PerformClick()
-                   End Sub)
+            ClickOnExternSystem(windows, restore)
             Assert.StartsWith("DRATEREX Hardware Migration - Could not find data: Could not find backupfolder", Ui.Answered.Last())
         Next
         Assert.Equal(ExternSystem.SystemHive, File.ReadAllLines(ExternSystem.Config(windows, "system")))

@@ -6,4 +6,4 @@ cd "$(dirname "$0")/.."
 bash stubs/start-server.sh
 dotnet build tests/DPHwMig.Tests.vbproj
 export MONO_IOMAP=all PATH="$PWD/stubs/REG:$PATH" MONO_REGISTRY_PATH="$(mktemp -d)"
-xvfb-run -a -s "-screen 0 1024x768x24" mono tests/bin/xunit.console.exe tests/bin/DPHwMig.Tests.dll
+xvfb-run -a -s "-screen 0 1024x768x24" mono tests/bin/xunit.console.exe tests/bin/DPHwMig.Tests.dll -noappdomain
