@@ -4,26 +4,27 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs the program's forms on one UI thread, answers its message and input boxes, and sets up the
+''' Runs the program's forms on one UI thread, answers its message boxes (Yes, else OK) and input boxes, and sets up the
 ''' screens as the program itself joins them.
 ''' </summary>
 Friend Module Ui
 
     Private host As Form
+    Private uiThread As Thread
+    Private ReadOnly ready As New ManualResetEvent(False)
     ''' <summary>"title: text" of each message or input box answered during the last Run.</summary>
     Friend ReadOnly Answered As New List(Of String)
-    ''' <summary>The button that the next message boxes get ("Yes", "No"); else Yes or OK.</summary>
-    Friend Reply As String
     ''' <summary>What the next input boxes get typed in.</summary>
     Friend InputText As String = ""
 
     Friend Sub Run(ByVal action As Action)
         If host Is Nothing Then
-            Dim uiThread As New Thread(AddressOf UiLoop)
+            uiThread = New Thread(AddressOf UiLoop)
             uiThread.SetApartmentState(ApartmentState.STA)
             uiThread.IsBackground = True
             uiThread.Start()
             ready.WaitOne()
+            AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf EndUiLoop
         End If
         Answered.Clear()
         Dim failure As Exception = Nothing
@@ -34,12 +35,9 @@ Friend Module Ui
                             failure = ex
                         End Try
                     End Sub)
-        Reply = Nothing
         InputText = ""
         If failure IsNot Nothing Then Throw New TargetInvocationException(failure)
     End Sub
-
-    Private ReadOnly ready As New ManualResetEvent(False)
 
     Private Sub UiLoop()
         host = New Form
@@ -49,6 +47,12 @@ Friend Module Ui
         timer.Start()
         ready.Set()
         Application.Run()
+    End Sub
+
+    ''' <summary>Ends the message loop before the runner exits, which would abort the thread.</summary>
+    Private Sub EndUiLoop(ByVal sender As Object, ByVal e As EventArgs)
+        host.BeginInvoke(New Action(AddressOf Application.ExitThread))
+        uiThread.Join(5000)
     End Sub
 
     Friend ReadOnly Property Forms As DP_HwMig.My.MyProject.MyForms
@@ -67,7 +71,7 @@ Friend Module Ui
                 input.Text = InputText
             Next
             Dim buttons As List(Of Button) = AllControls(box).OfType(Of Button)().ToList()
-            Dim button As Button = If(buttons.Find(Function(b) b.Text.Replace("&", "") = If(Reply, "Yes")), buttons.Find(Function(b) b.Text.Replace("&", "") = "OK"))
+            Dim button As Button = If(buttons.Find(Function(b) b.Text.Replace("&", "") = "Yes"), buttons.Find(Function(b) b.Text.Replace("&", "") = "OK"))
             button.PerformClick()
         Next
     End Sub
