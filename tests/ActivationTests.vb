@@ -17,9 +17,8 @@ Public Class ActivationTests
     ''' <summary>Check on the activation screen and on the main screen, with ids typed as the user does.</summary>
     <Fact>
     Public Sub Check_AnswersFromTheSupportedIds()
-        Dim screens As New Dictionary(Of String, Func(Of Button)) From {
-            {"activation", Function() Ui.ActivationScreen().Button2}, {"main", Function() Ui.MainScreen().check_btn}}
-        For Each checkButton As Func(Of Button) In screens.Values
+        Dim checkButtons As Func(Of Button)() = {Function() Ui.ActivationScreen().Button2, Function() Ui.MainScreen().check_btn}
+        For Each checkButton As Func(Of Button) In checkButtons
             Assert.Equal("DRATEREX Hardware Migration Driver is compatible: Driver is compatible!", Check(checkButton, "PCI\VEN_1B4B&DEV_9123"))
             Assert.StartsWith("DRATEREX Hardware Migration Driver is not compatible!: Driver is not compatible!", Check(checkButton, "PCI\VEN_8086&DEV_0001"))
             Assert.StartsWith("DRATEREX Hardware Migration input syntax error: Please check your input!", Check(checkButton, "PCI\VEN_8086"))

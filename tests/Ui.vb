@@ -76,7 +76,7 @@ Friend Module Ui
         Next
     End Sub
 
-    Friend Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+    Private Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
 
@@ -105,15 +105,17 @@ Friend Module Ui
     ''' <summary>The activation screen, as Hauptform_Load shows it when the server has no licence.</summary>
     Friend Function ActivationScreen() As Vorladen
         Dim screen As New Vorladen
-        ShownHauptform().Panel1.Controls.Clear()
-        Forms.Hauptform.Panel1.Controls.Add(screen)
+        Dim form As Hauptform = ShownHauptform()
+        form.Panel1.Controls.Clear()
+        form.Panel1.Controls.Add(screen)
         Return screen
     End Function
 
     ''' <summary>The main screen, where the program goes after an accepted activation.</summary>
     Friend Function MainScreen() As Hauptfenster
-        ShownHauptform().hauptfenster()
-        Return Forms.Hauptform.usrCntl
+        Dim form As Hauptform = ShownHauptform()
+        form.hauptfenster()
+        Return form.usrCntl
     End Function
 
 End Module

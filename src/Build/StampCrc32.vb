@@ -11,10 +11,12 @@ Module StampCrc32
         If bytes.Count > 8 AndAlso Crc32Hex(bytes, bytes.Count - 8) = Encoding.ASCII.GetString(bytes.ToArray(), bytes.Count - 8, 8) Then
             Return
         End If
-        While Crc32Hex(bytes, bytes.Count).Length < 8
+        Dim stamp As String = Crc32Hex(bytes, bytes.Count)
+        While stamp.Length < 8
             bytes.Add(0)
+            stamp = Crc32Hex(bytes, bytes.Count)
         End While
-        bytes.AddRange(Encoding.ASCII.GetBytes(Crc32Hex(bytes, bytes.Count)))
+        bytes.AddRange(Encoding.ASCII.GetBytes(stamp))
         File.WriteAllBytes(args(0), bytes.ToArray())
     End Sub
 
