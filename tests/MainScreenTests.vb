@@ -41,6 +41,16 @@ Public Class MainScreenTests
     End Sub
 
     <Fact>
+    Public Sub BackupRegOnTheLocalSystem_CreatesARestorePoint()
+        Ui.Run(Sub()
+                   Dim screen As Hauptfenster = Ui.MainScreen()
+                   screen.local_system_rb.PerformClick()
+                   screen.backup_reg_btn.PerformClick()
+               End Sub)
+        Assert.Equal({"DRATEREX Hardware Migration - Backup Reg successfully!: Restore Point created successfully"}, Ui.Answered)
+    End Sub
+
+    <Fact>
     Public Sub BackupReg_CopiesTheFiveHivesToDP_REG_BACKUP()
         Dim windows As String = ExternSystem.Create()
         ClickOnExternSystem(windows, Function(s) s.backup_reg_btn)
