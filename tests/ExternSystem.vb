@@ -6,6 +6,9 @@ Friend Module ExternSystem
 
     Friend Const Header As String = "Windows Registry Editor Version 5.00"
 
+    ''' <summary>The five hive files of system32\config that Backup REG and the restores copy.</summary>
+    Friend ReadOnly Hives As String() = {"system", "software", "security", "default", "sam"}
+
     ''' <summary>
     ''' SYSTEM hive written in the order that REG UNLOAD writes: control set 1 is the default and holds
     ''' a supported id of iastor, one of pciide served by atapi and an unknown id; control set 2 holds
@@ -33,7 +36,7 @@ Friend Module ExternSystem
         Directory.CreateDirectory(Path.Combine(windows, "system32", "config"))
         Directory.CreateDirectory(Path.Combine(windows, "system32", "drivers"))
         File.WriteAllLines(Config(windows, "system"), If(systemLines, SystemHive))
-        For Each hive As String In {"software", "security", "default", "sam"}
+        For Each hive As String In Hives.Except({"system"})
             File.WriteAllLines(Config(windows, hive), {Header, "", "[" & hive & "]", ""})
         Next
         Return windows

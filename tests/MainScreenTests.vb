@@ -55,7 +55,7 @@ Public Class MainScreenTests
         Dim windows As String = ExternSystem.Create()
         ClickOnExternSystem(windows, Function(s) s.backup_reg_btn)
         Assert.Equal({"DRATEREX Hardware Migration - REG backup complete: Registry backup finished with success."}, Ui.Answered)
-        For Each hive As String In {"system", "software", "security", "default", "sam"}
+        For Each hive As String In ExternSystem.Hives
             Assert.Equal(File.ReadAllText(ExternSystem.Config(windows, hive)), File.ReadAllText(ExternSystem.Config(windows, "DP_REG_BACKUP/" & hive)))
         Next
     End Sub
@@ -65,7 +65,7 @@ Public Class MainScreenTests
         Dim windows As String = ExternSystem.Create()
         For Each backup As String In {"DP_REG_BACKUP", "DP_REG_BACKUP_ORIG"}
             Directory.CreateDirectory(ExternSystem.Config(windows, backup))
-            For Each hive As String In {"system", "software", "security", "default", "sam"}
+            For Each hive As String In ExternSystem.Hives
                 File.WriteAllText(ExternSystem.Config(windows, backup & "/" & hive), backup & " " & hive)
             Next
         Next
@@ -74,7 +74,7 @@ Public Class MainScreenTests
         For Each restore In screens
             ClickOnExternSystem(windows, restore.Value)
             Assert.Equal("DRATEREX Hardware Migration - REG restore complete: Registry restore finished with success.", Ui.Answered.Last())
-            For Each hive As String In {"system", "software", "security", "default", "sam"}
+            For Each hive As String In ExternSystem.Hives
                 Assert.Equal(restore.Key & " " & hive, File.ReadAllText(ExternSystem.Config(windows, hive)))
             Next
         Next
