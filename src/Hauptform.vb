@@ -136,7 +136,13 @@ Public Class Hauptform
         End Try
 
 load_pci_lists:
-        Dim PCI_ID_LISTEN As MySqlLib3.MySqlLib.ResultCollection = db.Query("SELECT * FROM `EASYMIG_PCIENUM`")
+        Dim PCI_ID_LISTEN As MySqlLib3.MySqlLib.ResultCollection
+        Try
+            PCI_ID_LISTEN = db.Query("SELECT * FROM `EASYMIG_PCIENUM`")
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "DRATEREX Hardware Migration - EX-0")
+            Exit Sub
+        End Try
         For Each itm In PCI_ID_LISTEN.Row
             Select Case itm.Columns("DRIVER")
                 Case "iastor"
@@ -173,8 +179,9 @@ load_pci_lists:
         Dim lngBufferSize As Integer
         Dim bytBuffer() As Byte
         Dim lngCount As Integer
+        Dim FS As FileStream = Nothing
         Try
-            Dim FS As New FileStream(sFileName, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
+            FS = New FileStream(sFileName, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
             ' Initialisieren
             dblCRC_StartValue = -1
             ReDim bytBuffer(0 To (FS.Length - 9))
@@ -207,6 +214,8 @@ load_pci_lists:
             GetCRC32minus8 = Hex(Not (dblCRC_StartValue))
         Catch ex As Exception
             GetCRC32minus8 = ""
+        Finally
+            If Not FS Is Nothing Then FS.Close()
         End Try
     End Function
 
