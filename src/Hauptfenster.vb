@@ -243,8 +243,8 @@ Public Class Hauptfenster
 
                     ' prüfen ob Storport.sys aktuell
 
-                    If My.Computer.FileSystem.FileExists(copyquelle_txtbox.Text & "system32\drivers\Storport.sys") Then
-                        If My.Computer.FileSystem.GetFileInfo(copyquelle_txtbox.Text & "system32\drivers\Storport.sys").LastWriteTime.Date < sp4_datum Then
+                    If My.Computer.FileSystem.FileExists(Hauptform.copyquelletextbox_str & "system32\drivers\Storport.sys") Then
+                        If My.Computer.FileSystem.GetFileInfo(Hauptform.copyquelletextbox_str & "system32\drivers\Storport.sys").LastWriteTime.Date < sp4_datum Then
                             MsgBox("ATTENTION: ' DRATEREX Hardware Migration' detected an old storport.sys driver file, which may cause a lot of problems during boot. Please see documentation of DRATEREX Hardware Migration Tool regarding this issue.", MsgBoxStyle.Critical, "DRATEREX Hardware Migration - Probably boot failure warning")
                         End If
                     End If
@@ -254,8 +254,8 @@ Public Class Hauptfenster
                     ' Storport prüfen
                     sp4_datum = #2/12/2007#
                     betriebssystem = "XP"
-                    If My.Computer.FileSystem.FileExists(copyquelle_txtbox.Text & "system32\drivers\Storport.sys") Then
-                        If My.Computer.FileSystem.GetFileInfo(copyquelle_txtbox.Text & "system32\drivers\Storport.sys").LastWriteTime.Date < sp4_datum Then
+                    If My.Computer.FileSystem.FileExists(Hauptform.copyquelletextbox_str & "system32\drivers\Storport.sys") Then
+                        If My.Computer.FileSystem.GetFileInfo(Hauptform.copyquelletextbox_str & "system32\drivers\Storport.sys").LastWriteTime.Date < sp4_datum Then
                             MsgBox("ATTENTION: ' DRATEREX Hardware Migration' detected an old storport.sys driver file, which may cause a lot of problems during boot. Please see documentation of DRATEREX Hardware Migration Tool regarding this issue.", MsgBoxStyle.Critical, "DRATEREX Hardware Migration - Probably boot failure warning")
                         End If
                     End If
@@ -263,8 +263,8 @@ Public Class Hauptfenster
                     ' OS Windows Vista
                     ' prüfen ab Vista SP1 für SATA treiber
                     vista_sp1_datum = #5/4/2009#
-                    If My.Computer.FileSystem.FileExists(copyquelle_txtbox.Text & "system32\drivers\Storport.sys") Then
-                        If My.Computer.FileSystem.GetFileInfo(copyquelle_txtbox.Text & "system32\drivers\Storport.sys").LastWriteTime.Date < vista_sp1_datum Then
+                    If My.Computer.FileSystem.FileExists(Hauptform.copyquelletextbox_str & "system32\drivers\Storport.sys") Then
+                        If My.Computer.FileSystem.GetFileInfo(Hauptform.copyquelletextbox_str & "system32\drivers\Storport.sys").LastWriteTime.Date < vista_sp1_datum Then
                             MsgBox("ATTENTION: ' DRATEREX Hardware Migration' detected an old storport.sys driver file, which may cause a lot of problems during boot. Please see documentation of DRATEREX Hardware Migration Tool regarding this issue.", MsgBoxStyle.Critical, "DRATEREX Hardware Migration - Probably boot failure warning")
                         End If
                     End If
@@ -282,8 +282,8 @@ Public Class Hauptfenster
                     betriebssystem = "7"
 
                     ' prüfen ab Win 7 für SATA treiber
-                    If My.Computer.FileSystem.FileExists(copyquelle_txtbox.Text & "system32\drivers\Storport.sys") Then
-                        If My.Computer.FileSystem.GetFileInfo(copyquelle_txtbox.Text & "system32\drivers\Storport.sys").LastWriteTime.Date < win7_datum Then
+                    If My.Computer.FileSystem.FileExists(Hauptform.copyquelletextbox_str & "system32\drivers\Storport.sys") Then
+                        If My.Computer.FileSystem.GetFileInfo(Hauptform.copyquelletextbox_str & "system32\drivers\Storport.sys").LastWriteTime.Date < win7_datum Then
                             MsgBox("ATTENTION: ' DRATEREX Hardware Migration' detected an old storport.sys driver file, which may cause a lot of problems during boot. Please see documentation of DRATEREX Hardware Migration Tool regarding this issue.", MsgBoxStyle.Critical, "DRATEREX Hardware Migration - Probably boot failure warning")
                         End If
                     End If
@@ -390,7 +390,13 @@ Public Class Hauptfenster
         objMO.Dispose()
         objMO = Nothing
         Dim result_collection As MySqlLib3.MySqlLib.ResultCollection
-        result_collection = db.Query("INSERT INTO `EASYMIG_TEST` (`GUI`) VALUES ('" + sql_escape(GUI) + "')")
+        Try
+            result_collection = db.Query("INSERT INTO `EASYMIG_TEST` (`GUI`) VALUES ('" + sql_escape(GUI) + "')")
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "DRATEREX Hardware Migration - EX-0")
+            select_os_abort()
+            Exit Sub
+        End Try
 
         Hauptform.Enabled = True
         betriebssystem = os
@@ -427,6 +433,7 @@ Public Class Hauptfenster
             proc.WaitForExit()
             If Not proc.ExitCode = 0 Then
                 MsgBox("Access to external registry failed!", MsgBoxStyle.Critical, "DRATEREX Hardware Migration - Registry access error")
+                select_os_abort()
                 Exit Sub
             Else
                 proc.Close()
@@ -483,6 +490,7 @@ Public Class Hauptfenster
                         copyquelle_txtbox.Enabled = True
                         drsquelle_btn.Enabled = True
                         start_btn.Enabled = True
+                        GoTo copy_error
                     End Try
                 End If
             Else
@@ -520,6 +528,7 @@ Public Class Hauptfenster
                         copyquelle_txtbox.Enabled = True
                         drsquelle_btn.Enabled = True
                         start_btn.Enabled = True
+                        GoTo copy_error
                     End Try
                 End If
             Else
@@ -558,6 +567,7 @@ Public Class Hauptfenster
                         copyquelle_txtbox.Enabled = True
                         drsquelle_btn.Enabled = True
                         start_btn.Enabled = True
+                        GoTo copy_error
                     End Try
                 End If
             Else
@@ -597,6 +607,7 @@ Public Class Hauptfenster
                             copyquelle_txtbox.Enabled = True
                             drsquelle_btn.Enabled = True
                             start_btn.Enabled = True
+                            GoTo copy_error
                         End Try
                     End If
                 Else
@@ -632,6 +643,7 @@ Public Class Hauptfenster
                             copyquelle_txtbox.Enabled = True
                             drsquelle_btn.Enabled = True
                             start_btn.Enabled = True
+                            GoTo copy_error
                         End Try
                     End If
                 Else
@@ -674,6 +686,7 @@ Public Class Hauptfenster
                             copyquelle_txtbox.Enabled = True
                             drsquelle_btn.Enabled = True
                             start_btn.Enabled = True
+                            GoTo copy_error
                         End Try
                     End If
                 Else
@@ -711,6 +724,7 @@ Public Class Hauptfenster
                             copyquelle_txtbox.Enabled = True
                             drsquelle_btn.Enabled = True
                             start_btn.Enabled = True
+                            GoTo copy_error
                         End Try
                     End If
                 Else
@@ -750,6 +764,7 @@ Public Class Hauptfenster
                         copyquelle_txtbox.Enabled = True
                         drsquelle_btn.Enabled = True
                         start_btn.Enabled = True
+                        GoTo copy_error
                     End Try
                 End If
             Else
@@ -789,6 +804,7 @@ Public Class Hauptfenster
                         copyquelle_txtbox.Enabled = True
                         drsquelle_btn.Enabled = True
                         start_btn.Enabled = True
+                        GoTo copy_error
                     End Try
                 End If
             Else
@@ -825,6 +841,7 @@ Public Class Hauptfenster
                         copyquelle_txtbox.Enabled = True
                         drsquelle_btn.Enabled = True
                         start_btn.Enabled = True
+                        GoTo copy_error
                     End Try
                 End If
                 If Not My.Computer.FileSystem.FileExists(Hauptform.copyquelletextbox_str & "system32\drivers\amd_xata.sys") Or Hauptform.hauptfenster_standard = False Then
@@ -837,6 +854,7 @@ Public Class Hauptfenster
                         copyquelle_txtbox.Enabled = True
                         drsquelle_btn.Enabled = True
                         start_btn.Enabled = True
+                        GoTo copy_error
                     End Try
                 End If
             Else
@@ -873,6 +891,7 @@ Public Class Hauptfenster
                         copyquelle_txtbox.Enabled = True
                         drsquelle_btn.Enabled = True
                         start_btn.Enabled = True
+                        GoTo copy_error
                     End Try
                 End If
             Else
@@ -991,7 +1010,7 @@ Public Class Hauptfenster
                     ElseIf Not regkey_write Is Nothing Then
                         regkey_write.Close()
                     End If
-                    regkey_write.Close()
+                    If Not regkey_write Is Nothing Then regkey_write.Close()
                     regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Services\aliide", True)
                     If Not regkey_write Is Nothing And Hauptform.hauptfenster_standard = True Then
                         regkey_write.SetValue("Start", 0, Microsoft.Win32.RegistryValueKind.DWord)
@@ -1167,7 +1186,7 @@ Public Class Hauptfenster
                     End If
 
                 End If
-                If Hauptform.load_ahcix And Not is64bit Or os = "XP" And Not is64bit Then
+                If Hauptform.load_ahcix And Not is64bit Or os = "XP" And Not is64bit And Hauptform.load_amd_sata Then
                     regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Services\ahcix86", True)
                     If regkey_write Is Nothing Or Hauptform.hauptfenster_standard = False Then
                         If regkey_write Is Nothing Then
@@ -1405,7 +1424,7 @@ Public Class Hauptfenster
                     Next
                 End If
 
-                If Hauptform.load_ahcix And Not is64bit Or os = "XP" And Not is64bit Then
+                If Hauptform.load_ahcix And Not is64bit Or os = "XP" And Not is64bit And Hauptform.load_amd_sata Then
                     For Each ahcix_valuename In Hauptform.AHCIX_PCI_list
                         regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + ahcix_valuename, True)
                         If regkey_write Is Nothing Or Hauptform.hauptfenster_standard = False Then
@@ -1577,6 +1596,20 @@ Public Class Hauptfenster
         start_btn.Enabled = True
         MsgBox("Migration of drivers finished with success! " + vbCrLf + "The tool will exit now!", MsgBoxStyle.Information, "DRATEREX Hardware Migration - Finished with success")
         Application.Exit()
+        Exit Sub
+copy_error:
+        If Hauptform.hauptfenster_extern Then
+            Dim proc As New Process
+            proc.StartInfo.FileName = "REG"
+            proc.StartInfo.Arguments = "UNLOAD HKLM\DP_SYSTEM_TEMP"
+            proc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+            proc.Start()
+            proc.WaitForExit()
+            If Not proc.ExitCode = 0 Then
+                MsgBox("Error ULE Registry!", MsgBoxStyle.Critical, "DRATEREX Hardware Migration - ULE error")
+            End If
+            proc.Close()
+        End If
     End Sub
 
     Private Sub analyse_btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles analyse_btn.Click
@@ -1663,7 +1696,7 @@ Public Class Hauptfenster
             copyquelle_txtbox.Enabled = True
             drsquelle_btn.Enabled = True
             start_btn.Enabled = True
-            Exit Sub
+            GoTo unload_system_temp
         End If
         system_reg_key.Close()
         Dim enum_ControlSet As String
@@ -1774,6 +1807,7 @@ Public Class Hauptfenster
         Next
         InListOutput.Visible = True
         system_reg_key.Close()
+unload_system_temp:
         If extern_system_rb.Checked = True Then
             Dim proc As New Process
             proc.StartInfo.FileName = "REG"

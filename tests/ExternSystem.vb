@@ -23,7 +23,6 @@ Friend Module ExternSystem
         "[ControlSet001\Control\CriticalDeviceDatabase\pci#ven_8086&dev_2922&cc_0106]", """Service""=""iastor""", "",
         "[ControlSet001\Control\CriticalDeviceDatabase\pci#ven_9999&dev_0001]", """Service""=""other""", "",
         "[ControlSet001\Services]", "",
-        "[ControlSet001\Services\viaide]", """Start""=dword:00000003", "",
         "[ControlSet002]", "",
         "[ControlSet002\Control]", "",
         "[ControlSet002\Control\CriticalDeviceDatabase]", "",

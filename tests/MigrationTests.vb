@@ -6,8 +6,8 @@ Public Class MigrationTests
 
     Private Shared ReadOnly Data As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "7", "x32")
 
-    ''' <summary>Opens selectosbox for Windows 7 32-bit over the main screen, as start_Click does.</summary>
-    Private Shared Function SelectOs(ByVal windows As String, ByVal standard As Boolean) As selectosbox
+    ''' <summary>Opens selectosbox for a 32-bit Windows (7 unless os says) over the main screen, as start_Click does.</summary>
+    Private Shared Function SelectOs(ByVal windows As String, ByVal standard As Boolean, Optional ByVal os As String = "7") As selectosbox
         Dim screen As Hauptfenster = Ui.MainScreen()
         screen.copyquelle_txtbox.Text = windows
         If standard Then screen.Standard_rb.PerformClick() Else screen.aggressiv_rb.PerformClick()
@@ -16,14 +16,14 @@ Public Class MigrationTests
         Ui.Forms.Hauptform.copyquelletextbox_str = windows & "\"
         Dim box As selectosbox = Ui.Forms.selectosbox
         box.Visible = True
-        box.Selectos("7", False)
+        box.Selectos(os, False)
         Ui.Forms.Hauptform.Enabled = False
         Return box
     End Function
 
-    Private Shared Sub Migrate(ByVal windows As String, ByVal standard As Boolean, ByVal ParamArray drivers As String())
+    Private Shared Sub Migrate(ByVal windows As String, ByVal standard As Boolean, ByVal os As String, ByVal ParamArray drivers As String())
         Ui.Run(Sub()
-                   Dim box As selectosbox = SelectOs(windows, standard)
+                   Dim box As selectosbox = SelectOs(windows, standard, os)
                    For Each driver As String In drivers
                        CType(box.Controls.Find(driver & "_cb", True)(0), CheckBox).Checked = True
                    Next
@@ -34,15 +34,15 @@ Public Class MigrationTests
     <Fact>
     Public Sub Migration_CopiesDriversAndWritesServicesAndCriticalDevicesOfTheDefaultControlSet()
         Dim windows As String = ExternSystem.Create()
-        Migrate(windows, True, "iastor", "amd_sata")
+        Migrate(windows, True, "7", "iastor", "amd_sata", "pciide")
         Assert.Equal({"DRATEREX Hardware Migration - Finished with success: Migration of drivers finished with success! " & vbCrLf & "The tool will exit now!"}, Ui.Answered)
         Assert.Equal(ExternSystem.SystemHive, File.ReadAllLines(ExternSystem.Config(windows, "DP_REG_BACKUP_ORIG/system")))
-        For Each driver As String In {"iastor.sys", "amd_sata.sys", "amd_xata.sys"}
+        For Each driver As String In {"iastor.sys", "amd_sata.sys", "amd_xata.sys", "pciide.sys"}
             Assert.Equal(File.ReadAllText(Path.Combine(Data, driver)), File.ReadAllText(Path.Combine(windows, "system32", "drivers", driver)))
         Next
-        Assert.False(File.Exists(Path.Combine(windows, "system32", "drivers", "pciide.sys")))
+        Assert.False(File.Exists(Path.Combine(windows, "system32", "drivers", "jraid.sys")))
         Dim hive As String = ExternSystem.Config(windows, "system")
-        For Each service As String In {"iastor", "amd_sata"}
+        For Each service As String In {"iastor", "amd_sata", "pciide"}
             Dim values As List(Of String) = ExternSystem.Section(hive, "ControlSet001\Services\" & service)
             Assert.Contains("""Start""=dword:00000000", values)
             Assert.Contains("""ErrorControl""=dword:00000001", values)
@@ -61,26 +61,47 @@ Public Class MigrationTests
     <Fact>
     Public Sub ExistingService_StandardOnlySetsStart_AggressiveRewrites()
         Dim hive As New List(Of String)(ExternSystem.SystemHive)
-        hive.InsertRange(hive.IndexOf("[ControlSet001\Services\viaide]"), {"[ControlSet001\Services\iastor]", """ErrorControl""=dword:00000000", """Group""=""Own group""", """Start""=dword:00000003", ""})
+        hive.InsertRange(hive.IndexOf("[ControlSet002]"), {"[ControlSet001\Services\iastor]", """ErrorControl""=dword:00000000", """Group""=""Own group""", """Start""=dword:00000003", ""})
         Dim windows As String = ExternSystem.Create(hive.ToArray())
         Dim driverFile As String = Path.Combine(windows, "system32", "drivers", "iastor.sys")
         File.WriteAllText(driverFile, "installed driver")
-        Migrate(windows, True, "iastor")
+        Migrate(windows, True, "7", "iastor")
         Assert.Equal({"""ErrorControl""=dword:00000000", """Group""=""Own group""", """Start""=dword:00000000"}, ExternSystem.Section(ExternSystem.Config(windows, "system"), "ControlSet001\Services\iastor"))
         Assert.Equal("installed driver", File.ReadAllText(driverFile))
-        Migrate(windows, False, "iastor")
+        Migrate(windows, False, "7", "iastor")
         Dim values As List(Of String) = ExternSystem.Section(ExternSystem.Config(windows, "system"), "ControlSet001\Services\iastor")
         Assert.Contains("""ErrorControl""=dword:00000001", values)
         Assert.Contains("""Group""=""SCSI miniport""", values)
         Assert.Equal(File.ReadAllText(Path.Combine(Data, "iastor.sys")), File.ReadAllText(driverFile))
     End Sub
 
+    ''' <summary>32-bit XP gets ahcix86 only for an AMD driver; a server gets Marvell's server driver.</summary>
     <Fact>
-    Public Sub MissingDriverFile_StopsTheMigrationAndUnloadsTheHive()
+    Public Sub DriverVariants_FollowTheOsAndServer()
+        Dim windows As String = ExternSystem.Create()
+        Dim hive As String = ExternSystem.Config(windows, "system")
+        Migrate(windows, True, "XP", "iastor")
+        Assert.Null(ExternSystem.Section(hive, "ControlSet001\Services\ahcix86"))
+        Assert.DoesNotContain("""Service""=""ahcix86""", File.ReadAllLines(hive))
+        Migrate(windows, True, "XP", "amd_sata")
+        Assert.Contains("""Start""=dword:00000000", ExternSystem.Section(hive, "ControlSet001\Services\ahcix86"))
+        Assert.True(File.Exists(Path.Combine(windows, "system32", "drivers", "ahcix86.sys")))
+        Ui.Run(Sub() Ui.Forms.Hauptform.is_server = True)
+        Try
+            Migrate(windows, True, "7", "marvell")
+        Finally
+            Ui.Run(Sub() Ui.Forms.Hauptform.is_server = False)
+        End Try
+        Assert.Equal(File.ReadAllText(Path.Combine(Data, "mv91xx.sys")), File.ReadAllText(Path.Combine(windows, "system32", "drivers", "mv91xx.sys")))
+    End Sub
+
+    ''' <summary>A driver file missing from the data folder, or one that can't be copied, stops before the hive is written.</summary>
+    <Fact>
+    Public Sub MissingOrUncopiableDriverFile_StopsTheMigrationAndUnloadsTheHive()
         Dim windows As String = ExternSystem.Create()
         File.Move(Path.Combine(Data, "iastor.sys"), Path.Combine(Data, "iastor.sys.away"))
         Try
-            Migrate(windows, True, "iastor")
+            Migrate(windows, True, "7", "iastor")
         Finally
             File.Move(Path.Combine(Data, "iastor.sys.away"), Path.Combine(Data, "iastor.sys"))
         End Try
@@ -88,6 +109,26 @@ Public Class MigrationTests
         Assert.Null(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("DP_SYSTEM_TEMP"))
         Assert.Equal(ExternSystem.SystemHive, File.ReadAllLines(ExternSystem.Config(windows, "system")))
         Assert.Empty(Directory.GetFiles(Path.Combine(windows, "system32", "drivers")))
+        Directory.CreateDirectory(Path.Combine(windows, "system32", "drivers", "iastor.sys"))
+        Migrate(windows, True, "7", "iastor")
+        Assert.StartsWith("DRATEREX Hardware Migration: ", Ui.Answered.Single())
+        Assert.Null(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("DP_SYSTEM_TEMP"))
+        Assert.Equal(ExternSystem.SystemHive, File.ReadAllLines(ExternSystem.Config(windows, "system")))
+    End Sub
+
+    <Fact>
+    Public Sub UnreachableServer_StopsTheMigrationAndGivesTheMainScreenBack()
+        Dim windows As String = ExternSystem.Create()
+        Dim connection As String = Environment.GetEnvironmentVariable("MYSQLLIB3_CONNECTION")
+        Environment.SetEnvironmentVariable("MYSQLLIB3_CONNECTION", "Server=localhost;Port=1")
+        Try
+            Migrate(windows, True, "7", "iastor")
+        Finally
+            Environment.SetEnvironmentVariable("MYSQLLIB3_CONNECTION", connection)
+        End Try
+        Assert.StartsWith("DRATEREX Hardware Migration - EX-0: ", Ui.Answered.Single())
+        Assert.False(Directory.Exists(ExternSystem.Config(windows, "DP_REG_BACKUP_ORIG")))
+        Ui.Run(Sub() Assert.True(Ui.Forms.Hauptform.Enabled))
     End Sub
 
     <Fact>
