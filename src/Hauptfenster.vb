@@ -555,7 +555,7 @@ Public Class Hauptfenster
         End If
 
         '''' PCI_IDE Treiber installation
-        If Hauptform.load_piciide Then
+        If Hauptform.load_pciide Then
             If My.Computer.FileSystem.FileExists(treiber_copy_quelle + "pciide.sys") Then
                 If Not My.Computer.FileSystem.FileExists(Hauptform.copyquelletextbox_str & "system32\drivers\pciide.sys") Or Hauptform.hauptfenster_standard = False Then
                     Try
@@ -671,7 +671,7 @@ Public Class Hauptfenster
         End If
 
         '''' Marvell Treiber installation
-        If Hauptform.load_marvel Then
+        If Hauptform.load_marvell Then
             If Not Hauptform.is_server Then
                 If My.Computer.FileSystem.FileExists(treiber_copy_quelle + "mvs91xx.sys") And My.Computer.FileSystem.FileExists(treiber_copy_quelle + "mv91xxm.dll") And My.Computer.FileSystem.FileExists(treiber_copy_quelle + "mvxxmm.sys") Then
                     If Not My.Computer.FileSystem.FileExists(Hauptform.copyquelletextbox_str & "system32\drivers\mvs91xx.sys") Or Hauptform.hauptfenster_standard = False Then
@@ -972,7 +972,7 @@ Public Class Hauptfenster
                         regkey_write.Close()
                     End If
                 End If
-                If Hauptform.load_piciide Then
+                If Hauptform.load_pciide Then
                     ' pciide service prüfen
 
                     regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Services\PCIIde", True)
@@ -1112,7 +1112,7 @@ Public Class Hauptfenster
                         End If
                     End If
                 End If
-                If Hauptform.load_marvel Then
+                If Hauptform.load_marvell Then
                     If Not Hauptform.is_server Then
                         regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Services\mvs91xx", True)
                         If regkey_write Is Nothing Or Hauptform.hauptfenster_standard = False Then
@@ -1282,7 +1282,7 @@ Public Class Hauptfenster
                         End If
                     Next
                 End If
-                If Hauptform.load_piciide Then
+                If Hauptform.load_pciide Then
                     For Each pciideriver_valuename In Hauptform.PCIIDE_PCI_list
                         regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + pciideriver_valuename, True)
                         If regkey_write Is Nothing Or Hauptform.hauptfenster_standard = False Then
@@ -1368,7 +1368,7 @@ Public Class Hauptfenster
                         Next
                     End If
                 End If
-                If Hauptform.load_marvel Then
+                If Hauptform.load_marvell Then
                     If Not Hauptform.is_server Then
                         For Each mvs91xx_valuename In Hauptform.MARVELL_PCI_list
                             regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + mvs91xx_valuename, True)
@@ -1481,7 +1481,7 @@ Public Class Hauptfenster
                 End If
                 '''''''' PCI bus
 
-                If Hauptform.load_intelide Or Hauptform.load_piciide Or Hauptform.load_viamraid Or Hauptform.load_marvel Then
+                If Hauptform.load_intelide Or Hauptform.load_pciide Or Hauptform.load_viamraid Or Hauptform.load_marvell Then
                     regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\primary_ide_channel", True)
                     If regkey_write Is Nothing Or Hauptform.hauptfenster_standard = False Then
                         If regkey_write Is Nothing Then

@@ -26,9 +26,9 @@ Public Class Hauptform
 
     Public load_iastor As Boolean = True
     Public load_intelide As Boolean = True
-    Public load_piciide As Boolean = True
+    Public load_pciide As Boolean = True
     Public load_viamraid As Boolean = True
-    Public load_marvel As Boolean = True
+    Public load_marvell As Boolean = True
     Public load_jraid As Boolean = True
     Public load_ahcix As Boolean = True
     Public load_amd_sata As Boolean = True

@@ -45,9 +45,9 @@ Public Class selectosbox
         ' called.
         Hauptform.load_iastor = iastor_cb.Checked
         Hauptform.load_intelide = intelide_cb.Checked
-        Hauptform.load_piciide = pciide_cb.Checked
+        Hauptform.load_pciide = pciide_cb.Checked
         Hauptform.load_viamraid = viamraid_cb.Checked
-        Hauptform.load_marvel = marvell_cb.Checked
+        Hauptform.load_marvell = marvell_cb.Checked
         Hauptform.load_jraid = jraid_cb.Checked
         Hauptform.load_ahcix = ahcix_cb.Checked
         Hauptform.load_amd_sata = amd_sata_cb.Checked
