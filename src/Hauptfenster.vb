@@ -919,8 +919,8 @@ Public Class Hauptfenster
         system_reg_key = My.Computer.Registry.LocalMachine.OpenSubKey(reg_root_key, True)
         Dim regkey_write As Microsoft.Win32.RegistryKey = Nothing
         Dim enum_ControlSet As String
-        Dim pciideriver_valuename As String
-        Dim intelideriver_valuename As String
+        Dim pciidedriver_valuename As String
+        Dim intelidedriver_valuename As String
         Dim iastordriver_valuename As String
         Dim viamraid_valuename As String
         Dim mvs91xx_valuename As String
@@ -1283,13 +1283,13 @@ Public Class Hauptfenster
                     Next
                 End If
                 If Hauptform.load_pciide Then
-                    For Each pciideriver_valuename In Hauptform.PCIIDE_PCI_list
-                        regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + pciideriver_valuename, True)
+                    For Each pciidedriver_valuename In Hauptform.PCIIDE_PCI_list
+                        regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + pciidedriver_valuename, True)
                         If regkey_write Is Nothing Or Hauptform.hauptfenster_standard = False Then
                             If regkey_write Is Nothing Then
-                                regkey_write = system_reg_key.CreateSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + pciideriver_valuename)
+                                regkey_write = system_reg_key.CreateSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + pciidedriver_valuename)
                                 regkey_write.Close()
-                                regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + pciideriver_valuename, True)
+                                regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + pciidedriver_valuename, True)
                             End If
                             regkey_write.SetValue("Service", "pciide", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.SetValue("ClassGUID", "{4D36E96A-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
@@ -1314,13 +1314,13 @@ Public Class Hauptfenster
                     End If
                 End If
                 If Hauptform.load_intelide Then
-                    For Each intelideriver_valuename In Hauptform.INTELIDE_PCI_list
-                        regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + intelideriver_valuename, True)
+                    For Each intelidedriver_valuename In Hauptform.INTELIDE_PCI_list
+                        regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + intelidedriver_valuename, True)
                         If regkey_write Is Nothing Or Hauptform.hauptfenster_standard = False Then
                             If regkey_write Is Nothing Then
-                                regkey_write = system_reg_key.CreateSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + intelideriver_valuename)
+                                regkey_write = system_reg_key.CreateSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + intelidedriver_valuename)
                                 regkey_write.Close()
-                                regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + intelideriver_valuename, True)
+                                regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + intelidedriver_valuename, True)
                             End If
                             regkey_write.SetValue("Service", "intelide", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.SetValue("ClassGUID", "{4D36E96A-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
@@ -1700,8 +1700,8 @@ copy_error:
         End If
         system_reg_key.Close()
         Dim enum_ControlSet As String
-        Dim pciideriver_valuename As String
-        Dim intelideriver_valuename As String
+        Dim pciidedriver_valuename As String
+        Dim intelidedriver_valuename As String
         Dim iastordriver_valuename As String
         Dim viamraid_valuename As String
         Dim mvs91xx_valuename As String
@@ -1726,24 +1726,24 @@ copy_error:
                     current_reg_key.Close()
                 End If
             Next
-            For Each pciideriver_valuename In Hauptform.PCIIDE_PCI_list
-                current_reg_key = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + pciideriver_valuename, True)
+            For Each pciidedriver_valuename In Hauptform.PCIIDE_PCI_list
+                current_reg_key = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + pciidedriver_valuename, True)
                 If Not current_reg_key Is Nothing Then
                     If Not current_reg_key.GetValue("Service").ToString.ToLower = "pciide" Then
-                        InListOutput.add_to_box("pciide (" + current_reg_key.GetValue("Service").ToString + ") = " + pciideriver_valuename)
+                        InListOutput.add_to_box("pciide (" + current_reg_key.GetValue("Service").ToString + ") = " + pciidedriver_valuename)
                     Else
-                        InListOutput.add_to_box("pciide = " + pciideriver_valuename)
+                        InListOutput.add_to_box("pciide = " + pciidedriver_valuename)
                     End If
                     current_reg_key.Close()
                 End If
             Next
-            For Each intelideriver_valuename In Hauptform.INTELIDE_PCI_list
-                current_reg_key = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + intelideriver_valuename, True)
+            For Each intelidedriver_valuename In Hauptform.INTELIDE_PCI_list
+                current_reg_key = system_reg_key.OpenSubKey(enum_ControlSet + "\Control\CriticalDeviceDatabase\" + intelidedriver_valuename, True)
                 If Not current_reg_key Is Nothing Then
                     If Not current_reg_key.GetValue("Service").ToString.ToLower = "intelide" Then
-                        InListOutput.add_to_box("intelide (" + current_reg_key.GetValue("Service").ToString + ") = " + intelideriver_valuename)
+                        InListOutput.add_to_box("intelide (" + current_reg_key.GetValue("Service").ToString + ") = " + intelidedriver_valuename)
                     Else
-                        InListOutput.add_to_box("intelide = " + intelideriver_valuename)
+                        InListOutput.add_to_box("intelide = " + intelidedriver_valuename)
                     End If
                     current_reg_key.Close()
                 End If
