@@ -1,6 +1,6 @@
 Public Class InListOutput
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub InListOutput_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
@@ -8,7 +8,7 @@ Public Class InListOutput
         ListBox1.Items.Add(pci.ToUpper.Replace("#", "\"))
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ok_btn.Click
+    Private Sub ok_btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ok_btn.Click
         Me.Close()
     End Sub
 

@@ -3,14 +3,14 @@ Public Class backtopriletrainfo
     Public Const engAGBLINKTEXT As String = "General business conditions of Sample Software GbR"
     Public Const engAGBLINK As String = "http://www.vendor.example/english/terms.htm"
     Public Const engabbrechen As String = "Abort"
-    Private papyallink As String = "https://www.paypal.com/cgi-bin/webscr?cmd=_s-xclick&hosted_button_id=YOUR_BUTTON_ID"
+    Private paypallink As String = "https://www.paypal.com/cgi-bin/webscr?cmd=_s-xclick&hosted_button_id=YOUR_BUTTON_ID"
 
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ok_btn.Click
+    Private Sub ok_btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ok_btn.Click
         ' Without the tick, the click does nothing and the dialog stays open.
         If CheckBox1.Checked = True Then
             ' Process.Start hands the URL to the shell, so the default browser opens it.
-            System.Diagnostics.Process.Start(papyallink)
+            System.Diagnostics.Process.Start(paypallink)
             Me.Close()
         End If
 
@@ -30,7 +30,7 @@ Public Class backtopriletrainfo
     ''' <summary>
     ''' Closes without opening the payment page.
     ''' </summary>
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Me.Close()
     End Sub
 
