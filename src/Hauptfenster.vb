@@ -116,7 +116,7 @@ Public Class Hauptfenster
                 Exit Sub
             End If
         Next
-        MsgBox("Driver is not compatible! Please contact us via email: ""support@vendor.example"" " & vbCrLf & "Currently not supported vendor and device id's could be implemented by Priletra in about 24 hours for already supported drivers." & vbCrLf & vbCrLf & "Actual supported drivers are:" & vbCrLf & vbCrLf & "iastor (Intel AHCI driver)" & vbCrLf & "pciide (Standard Microsoft PCI UDMA driver)" & vbCrLf & "intelide (Standard Intel UDMA driver)" & vbCrLf & "viamraid (VIA UDMA driver)" & vbCrLf & "mvs91xx (Marvell RAID\IDE\AHCI driver)" & vbCrLf & "ahcix64/86 (AMD RAID driver)" & vbCrLf & "amd_sata (AMD Sata\AHCI driver)", MsgBoxStyle.Critical, "DRATEREX Hardware Migration Driver is not compatible!")
+        MsgBox("Driver is not compatible! Please contact us via email: ""support@vendor.example"" " & vbCrLf & "Currently not supported vendor and device id's could be implemented by Priletra in about 24 hours for already supported drivers." & vbCrLf & vbCrLf & "Actual supported drivers are:" & vbCrLf & vbCrLf & Constanten.DP_Driver_List, MsgBoxStyle.Critical, "DRATEREX Hardware Migration Driver is not compatible!")
     End Sub
 
     Private Sub extern_system_rb_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles extern_system_rb.CheckedChanged

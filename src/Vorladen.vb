@@ -125,7 +125,7 @@ Public Class Vorladen
                 Exit Sub
             End If
         Next
-        MsgBox("Driver is not compatible! Please contact us via email: ""support@license-server.example"" " & vbNewLine & "Currently not supported vendor and device id's could be implemented by Priletra in about 24 hours for already supported drivers." & vbNewLine & vbNewLine & "Actual supported drivers are:" & vbNewLine & vbNewLine & "iastor (Intel AHCI driver)" & vbNewLine & "pciide (Standard Microsoft PCI UDMA driver)" & vbNewLine & "intelide (Standard Intel UDMA driver)" & vbNewLine & "viamraid (VIA UDMA driver)" & vbNewLine & "mvs91xx (Marvell RAID\IDE\AHCI driver)" & vbNewLine & "ahcix64/86 (AMD RAID driver)" & vbNewLine & "amd_sata (AMD Sata\AHCI driver)", MsgBoxStyle.Critical, "DRATEREX Hardware Migration Driver is not compatible!")
+        MsgBox("Driver is not compatible! Please contact us via email: ""support@license-server.example"" " & vbNewLine & "Currently not supported vendor and device id's could be implemented by Priletra in about 24 hours for already supported drivers." & vbNewLine & vbNewLine & "Actual supported drivers are:" & vbNewLine & vbNewLine & Constanten.DP_Driver_List, MsgBoxStyle.Critical, "DRATEREX Hardware Migration Driver is not compatible!")
     End Sub
 
     Private Function SqlText(ByVal value As String) As String
