@@ -445,7 +445,6 @@ Public Class Hauptfenster
         End If
         Dim system_reg_key As Microsoft.Win32.RegistryKey
         system_reg_key = My.Computer.Registry.LocalMachine.OpenSubKey(reg_root_key & "\Select")
-        Dim current_reg_key As Microsoft.Win32.RegistryKey = Nothing
 
         Dim last_known_good As Integer = Nothing
         Dim standard_boot As Integer = Nothing
@@ -1276,7 +1275,6 @@ Public Class Hauptfenster
                             regkey_write.SetValue("Service", "iastor", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.SetValue("ClassGUID", "{4D36E96A-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.Close()
-                            regkey_write.Close()
                         ElseIf Not regkey_write Is Nothing Then 'Standart=True
                             regkey_write.Close()
                         End If
@@ -1293,7 +1291,6 @@ Public Class Hauptfenster
                             End If
                             regkey_write.SetValue("Service", "pciide", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.SetValue("ClassGUID", "{4D36E96A-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
-                            regkey_write.Close()
                             regkey_write.Close()
                         ElseIf Not regkey_write Is Nothing Then 'Standart=True
                             regkey_write.Close()
@@ -1325,7 +1322,6 @@ Public Class Hauptfenster
                             regkey_write.SetValue("Service", "intelide", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.SetValue("ClassGUID", "{4D36E96A-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.Close()
-                            regkey_write.Close()
                         ElseIf Not regkey_write Is Nothing Then 'Standart=True
                             regkey_write.Close()
                         End If
@@ -1344,7 +1340,6 @@ Public Class Hauptfenster
                                 regkey_write.SetValue("Service", "viamraid", Microsoft.Win32.RegistryValueKind.String)
                                 regkey_write.SetValue("ClassGUID", "{4D36E97B-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
                                 regkey_write.Close()
-                                regkey_write.Close()
                             ElseIf Not regkey_write Is Nothing Then 'Standart=True
                                 regkey_write.Close()
                             End If
@@ -1360,7 +1355,6 @@ Public Class Hauptfenster
                                 End If
                                 regkey_write.SetValue("Service", "viamrx64", Microsoft.Win32.RegistryValueKind.String)
                                 regkey_write.SetValue("ClassGUID", "{4D36E97B-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
-                                regkey_write.Close()
                                 regkey_write.Close()
                             ElseIf Not regkey_write Is Nothing Then 'Standart=True
                                 regkey_write.Close()
@@ -1381,7 +1375,6 @@ Public Class Hauptfenster
                                 regkey_write.SetValue("Service", "mvs91xx", Microsoft.Win32.RegistryValueKind.String)
                                 regkey_write.SetValue("ClassGUID", "{4D36E97B-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
                                 regkey_write.Close()
-                                regkey_write.Close()
                             ElseIf Not regkey_write Is Nothing Then 'Standart=True
                                 regkey_write.Close()
                             End If
@@ -1397,7 +1390,6 @@ Public Class Hauptfenster
                                 End If
                                 regkey_write.SetValue("Service", "mv91xx", Microsoft.Win32.RegistryValueKind.String)
                                 regkey_write.SetValue("ClassGUID", "{4D36E97B-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
-                                regkey_write.Close()
                                 regkey_write.Close()
                             ElseIf Not regkey_write Is Nothing Then 'Standart=True
                                 regkey_write.Close()
@@ -1417,7 +1409,6 @@ Public Class Hauptfenster
                             regkey_write.SetValue("Service", "jraid", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.SetValue("ClassGUID", "{4D36E97B-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.Close()
-                            regkey_write.Close()
                         ElseIf Not regkey_write Is Nothing Then 'Standart=True
                             regkey_write.Close()
                         End If
@@ -1435,7 +1426,6 @@ Public Class Hauptfenster
                             End If
                             regkey_write.SetValue("Service", "ahcix86", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.SetValue("ClassGUID", "{4D36E97B-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
-                            regkey_write.Close()
                             regkey_write.Close()
                         ElseIf Not regkey_write Is Nothing Then 'Standart=True
                             regkey_write.Close()
@@ -1455,7 +1445,6 @@ Public Class Hauptfenster
                             regkey_write.SetValue("Service", "ahcix64", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.SetValue("ClassGUID", "{4D36E97B-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.Close()
-                            regkey_write.Close()
                         ElseIf Not regkey_write Is Nothing Then 'Standart=True
                             regkey_write.Close()
                         End If
@@ -1472,7 +1461,6 @@ Public Class Hauptfenster
                             End If
                             regkey_write.SetValue("Service", "amd_sata", Microsoft.Win32.RegistryValueKind.String)
                             regkey_write.SetValue("ClassGUID", "{4D36E97B-E325-11CE-BFC1-08002BE10318}", Microsoft.Win32.RegistryValueKind.String)
-                            regkey_write.Close()
                             regkey_write.Close()
                         ElseIf Not regkey_write Is Nothing Then 'Standart=True
                             regkey_write.Close()
