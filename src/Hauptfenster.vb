@@ -1009,7 +1009,6 @@ Public Class Hauptfenster
                     ElseIf Not regkey_write Is Nothing Then
                         regkey_write.Close()
                     End If
-                    If Not regkey_write Is Nothing Then regkey_write.Close()
                     regkey_write = system_reg_key.OpenSubKey(enum_ControlSet + "\Services\aliide", True)
                     If Not regkey_write Is Nothing And Hauptform.hauptfenster_standard = True Then
                         regkey_write.SetValue("Start", 0, Microsoft.Win32.RegistryValueKind.DWord)
